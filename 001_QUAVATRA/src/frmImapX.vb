@@ -84,6 +84,58 @@ L0:
     End Sub
 
 
+    ''' <summary>
+    ''' Downloads each ticked folder's messages that meet StrSearch and SinceDate into TmpPath,
+    ''' until the folders are done or Cancel sets cmdCancel.Tag to "Y".
+    ''' </summary>
+    Private Sub cmdDownload_Click(ByVal sender As Object, ByVal e As EventArgs)
+        On Error GoTo L0
+        Dim oCondition As SearchCondition
+        Dim oMessage As MailMessage
+        Dim attachment As Attachment
+
+        oCondition = SearchCondition.All()
+        If Not String.IsNullOrEmpty(StrSearch) Then oCondition = oCondition.And(SearchCondition.Text(StrSearch))
+        If Not String.IsNullOrEmpty(SinceDate) Then oCondition = oCondition.And(SearchCondition.SentSince(CDate(SinceDate)))
+
+        cmdCancel.Tag = "N"
+        Label1.Visible = True
+
+        For Each sMailBox As String In ListBox1.CheckedItems
+
+            For Each uid As UInteger In objConImapX.Search(oCondition, sMailBox)
+
+                If cmdCancel.Tag = "Y" Then Exit For
+
+                oMessage = objConImapX.GetMessage(uid, False, sMailBox)
+                EmlCntr = EmlCntr + 1
+                Label1.Text = sMailBox & " : " & EmlCntr
+
+                File.WriteAllText(Path.Combine(TmpPath, EmlCntr & ".eml"), ToEml(oMessage))
+
+                For Each attachment In oMessage.Attachments
+                    SaveAttachment(attachment, Path.Combine(TmpPath, EmlCntr & "_" & attachment.Name))
+                Next
+
+                System.Windows.Forms.Application.DoEvents()
+
+            Next
+
+            If cmdCancel.Tag = "Y" Then Exit For
+
+        Next
+
+        cmdCancel.Tag = ""
+        Me.Close()
+        Exit Sub
+
+
+L0:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Downloading")
+        cmdCancel.Tag = ""
+    End Sub
+
+
     Private Sub frmImapX_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
     End Sub
