@@ -2,9 +2,9 @@ Imports PrefillBELLERA
 Imports PrefillBELLERA.BELLERA
 
 ''' <summary>
-''' Starts the prefill stand-in, on the port that App.config points the services at, with the
-''' records that the tests look up. Under the test host, Mono's settings provider looks for the
-''' config of an entry program that is not there, so the App.config values are set here.
+''' Starts the prefill stand-in with the records that the tests look up, and points the two
+''' service URLs at it. Under the test host, Mono's settings provider looks for the config of an
+''' entry program that is not there, so the URLs are set here instead of in an App.config.
 ''' </summary>
 Public Class PrefillServerFixture
 
@@ -51,9 +51,8 @@ Public Class PrefillServerFixture
                 <record callID="CIN" id="C6"><companyOrg1>F</companyOrg1><categoryCompany>CLSH</categoryCompany><subCatCompany>NONE</subCatCompany></record>
             </records>
         records.Save(data)
-        For Each setting As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/PrefillBELLERA.My.MySettings"), Configuration.ClientSettingsSection).Settings
-            PrefillBELLERA.My.MySettings.Default(setting.Name) = setting.Value.ValueXml.InnerText
-        Next
+        PrefillBELLERA.My.MySettings.Default("PrefillBELLERA_BELLERA_PrefillServiceService") = "http://localhost:8932/FOServicesWeb/NCAPrefillService"
+        PrefillBELLERA.My.MySettings.Default("PrefillBELLERA_SAGLLP_PrefillService") = "http://localhost:8932/FOServicesWeb/PrefillService"
 
         Dim server As New Threading.Thread(Sub() PrefillServer.PrefillServer.Main({data, "8932"})) With {.IsBackground = True}
         server.Start()
