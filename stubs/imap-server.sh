@@ -1,13 +1,13 @@
 #!/bin/bash
 # Stand-in mail server: starts Debian's dovecot as an IMAP server on 127.0.0.1:${IMAP_PORT:-10143},
-# with its own config, one user (${IMAP_USER:-tester}, password ${IMAP_PASSWORD:-secret}) and maildir
+# with its own config, one user (tester, password secret) and maildir
 # mail in a new temp folder, whose path it prints. Stop it with: dovecot -c <that folder>/dovecot.conf stop
 set -e
 dir=$(mktemp -d /tmp/imap-server.XXXXXX)
 chmod 755 "$dir"
 mkdir -p "$dir/mail"
 chown dovecot:dovecot "$dir/mail"
-echo "${IMAP_USER:-tester}:{PLAIN}${IMAP_PASSWORD:-secret}" > "$dir/passwd"
+echo "tester:{PLAIN}secret" > "$dir/passwd"
 cat > "$dir/dovecot.conf" <<CONF
 protocols = imap
 listen = 127.0.0.1

@@ -8,11 +8,9 @@ Imports MimeKit
 ''' <summary>How the client logs in; MailKit picks the mechanism.</summary>
 Public Enum AuthMethod
     Auto
-    Login
 End Enum
 
 Public Class ImapClient
-    Implements IDisposable
 
     Private ReadOnly client As New MailKit.Net.Imap.ImapClient()
 
@@ -36,10 +34,11 @@ Public Class ImapClient
     ''' <summary>The message with that UID, marked as read when seen is True.</summary>
     Public Function GetMessage(ByVal uid As UInteger, Optional ByVal seen As Boolean = True, Optional ByVal mailbox As String = Nothing) As MailMessage
         Dim folder As IMailFolder = Open(mailbox)
-        Dim mime As MimeMessage = folder.GetMessage(New UniqueId(uid))
+        Dim id As New UniqueId(uid)
+        Dim mime As MimeMessage = folder.GetMessage(id)
         Dim message As New MailMessage()
 
-        If seen Then folder.AddFlags(New UniqueId(uid), MessageFlags.Seen, True)
+        If seen Then folder.AddFlags(id, MessageFlags.Seen, True)
         ' The message's own headers only, not the MIME-Version that MailMessage starts with.
         message.Headers.Clear()
         For Each header As Header In mime.Headers.Concat(mime.Body.Headers)
@@ -74,11 +73,6 @@ Public Class ImapClient
 
     Public Sub Logout()
         If client.IsConnected Then client.Disconnect(True)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Logout()
-        client.Dispose()
     End Sub
 
     Private Function Open(ByVal mailbox As String) As IMailFolder
