@@ -128,6 +128,17 @@ Public Class QuavatraTests
     End Sub
 
     <Fact>
+    Public Sub Proceed_OverAnEarlierDownload_WritesEachAttachmentWhole()
+        Dim content() As Byte = {7, 8}
+        Append("INBOX", Mail(Token & " again", #12/1/2026#, attachment:=content))
+        File.WriteAllBytes(Path.Combine(Folder, "1_report.bin"), {1, 2, 3, 4, 5, 6})
+
+        RunMain(Sub(window) window.cmdDownload.PerformClick(), "127.0.0.1", Port, "False", "tester", "secret", Folder, Token)
+
+        Assert.Equal(content, File.ReadAllBytes(Path.Combine(Folder, "1_report.bin")))
+    End Sub
+
+    <Fact>
     Public Sub Cancel_StopsTheDownloadAfterTheCurrentMessage()
         Dim tag As Object = Nothing
         Append("INBOX", Mail(Token & " first", #12/1/2026#), Mail(Token & " second", #12/2/2026#))

@@ -245,7 +245,7 @@ L0:
             ' A stream longer than Integer.MaxValue overflows CInt and ends in the Catch.
             ReDim mByteArray(CInt(attachment.ContentStream.Length - 1))
             mBytesRead = attachment.ContentStream.Read(mByteArray, 0, CInt(attachment.ContentStream.Length))
-            bw = New BinaryWriter(New System.IO.FileStream(FilePath, FileMode.OpenOrCreate, FileAccess.Write, FileShare.None))
+            bw = New BinaryWriter(New System.IO.FileStream(FilePath, FileMode.Create, FileAccess.Write, FileShare.None))
             bw.Write(mByteArray)
             bw.Close()
 
