@@ -118,11 +118,13 @@ Public Class QuavatraTests
         Assert.Equal(4, Directory.GetFiles(Folder).Length)
         Assert.Equal(content, File.ReadAllBytes(Path.Combine(Folder, one & "_report.bin")))
         Assert.Contains("From: Sender <sender@example.com>", emls(one))
+        Assert.Contains("Subject: " & Token & " one", emls(one).Split({Environment.NewLine & Environment.NewLine}, StringSplitOptions.None)(0))
         Assert.Contains("Body of " & Token & " one", emls(one))
         Assert.Contains("Html Body" & Environment.NewLine, emls(one))
         Assert.Contains("<p>Html of one</p>", emls(one))
         Assert.Contains("name:report.bin", emls(one))
         Assert.Contains("content-type:application/octet-stream", emls(one))
+        Assert.Contains("content-transfer-encoding:Base64", emls(one))
         Assert.Single(emls.Values, Function(eml) eml.Contains("Body of " & Token & " three"))
         Assert.DoesNotContain(emls.Values, Function(eml) eml.Contains("Html Body") AndAlso Not eml.Contains(Token & " one"))
     End Sub

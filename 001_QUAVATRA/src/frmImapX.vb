@@ -156,9 +156,7 @@ L0:
 
         For Each arg In message.Headers.AllKeys
 
-            ' Each header line is followed by a blank line.
             sb.AppendLine(String.Format("{0}: {1}", arg, message.Headers(arg)))
-            sb.AppendLine()
         Next
 
         sb.AppendLine()
@@ -199,7 +197,7 @@ L0:
             sb.AppendLine("--" & Convert.ToString(message.AlternateViews(0).ContentId) & "--")
             sb.AppendLine(" base-uri:" & Convert.ToString(message.AlternateViews(0).BaseUri))
             sb.AppendLine(" content-type:" & Convert.ToString(message.AlternateViews(0).ContentType))
-            sb.AppendLine(" transfer-encoding:" & Convert.ToString(message.AlternateViews(0).TransferEncoding))
+            sb.AppendLine(" transfer-encoding:" & message.AlternateViews(0).TransferEncoding.ToString())
             sb.AppendLine(New StreamReader(message.AlternateViews(0).ContentStream).ReadToEnd)
             sb.AppendLine()
             sb.AppendLine("--" & Convert.ToString(message.AlternateViews(0).ContentId) & "--")
@@ -217,7 +215,7 @@ L0:
                 sb.AppendLine("--" & Convert.ToString(attachment.ContentId) & "--")
                 sb.AppendLine("name:" & Convert.ToString(attachment.Name))
                 sb.AppendLine("content-type:" & Convert.ToString(attachment.ContentType))
-                sb.AppendLine("content-transfer-encoding:" & Convert.ToString(attachment.TransferEncoding))
+                sb.AppendLine("content-transfer-encoding:" & attachment.TransferEncoding.ToString())
                 sb.AppendLine("content-disposition:" & Convert.ToString(attachment.ContentDisposition))
                 sb.AppendLine()
 
