@@ -174,15 +174,16 @@ L0:
 
             browser.DocumentText = message.Body
 
-            ' DocumentText loads asynchronously, so messages are pumped until it reads back the
-            ' body before Document.Body is used.
-            While (browser.DocumentText <> message.Body)
+            ' DocumentText loads asynchronously, so messages are pumped until the document has
+            ' loaded before Document.Body is used.
+            While (browser.ReadyState <> WebBrowserReadyState.Complete)
 
                 System.Windows.Forms.Application.DoEvents()
 
             End While
 
             sb.AppendLine(browser.Document.Body.InnerText)
+            browser.Dispose()
 
         Else
 
