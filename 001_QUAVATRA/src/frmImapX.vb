@@ -147,16 +147,16 @@ L0:
     ''' </summary>
     Public Shared Function ToEml(ByVal message As MailMessage) As String
 
-        Dim sb As Object = New StringBuilder()
+        Dim sb As New StringBuilder()
 
         Dim browser As WebBrowser
         Dim attachment As Attachment
 
-        Dim EmlBndry As Object
+        Dim EmlBndry As String
 
-        For Each arg In message.Headers.AllKeys
+        For Each headerName In message.Headers.AllKeys
 
-            sb.AppendLine(String.Format("{0}: {1}", arg, message.Headers(arg)))
+            sb.AppendLine(String.Format("{0}: {1}", headerName, message.Headers(headerName)))
         Next
 
         sb.AppendLine()
