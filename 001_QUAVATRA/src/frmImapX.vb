@@ -73,8 +73,8 @@ L0:
 
 
     Private Sub frmImapX_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        ' 27 is Escape; KeyPreview lets the form see it whichever control has focus.
-        If Asc(e.KeyChar) = 27 Then
+        ' KeyPreview lets the form see Escape whichever control has focus.
+        If Asc(e.KeyChar) = Keys.Escape Then
             If cmdCancel.Tag = "N" Then
                 cmdCancel.Tag = "Y"
             ElseIf cmdCancel.Tag = "" Then
