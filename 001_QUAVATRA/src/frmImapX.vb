@@ -22,7 +22,7 @@ Friend Class frmImapX
     ''' shows a message and returns False; an empty FromDate skips the date check.
     ''' </summary>
     Public Function InitMe(ByRef oConImapX As S22.Imap.ImapClient, ByVal vSrchStr As String, ByVal FromDate As String, ByVal vTmpPath As String) As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim aDate As DateTime
 
         ' An empty tag lets Cancel and Escape close the window; a tag of "N" is switched to "Y"
@@ -57,7 +57,7 @@ Friend Class frmImapX
         Return ListBox1.Items.Count > 0
 
 
-L0:
+ErrorHandler:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Listing Folders")
         Return InitMe
     End Function
@@ -89,7 +89,7 @@ L0:
     ''' until the folders are done or Cancel sets cmdCancel.Tag to "Y".
     ''' </summary>
     Private Sub cmdDownload_Click(ByVal sender As Object, ByVal e As EventArgs)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim oCondition As SearchCondition
         Dim oMessage As MailMessage
         Dim attachment As Attachment
@@ -130,7 +130,7 @@ L0:
         Exit Sub
 
 
-L0:
+ErrorHandler:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Downloading")
         cmdCancel.Tag = ""
     End Sub
